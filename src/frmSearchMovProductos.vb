@@ -7,6 +7,9 @@ Public Class frmSearchMovProductos
 
     Public CONN As String
     Public Company As String
+    ' The range of the last accepted dates, handed to the item evolution report.
+    Private FiltroDesde1 As Date
+    Private FiltroHasta1 As Date
 
 
     Public dsDataTmp As New DataSet
