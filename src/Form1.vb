@@ -33,8 +33,8 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Opens the entry chosen in ComboBox1. Items 0 to 3 show reports, and item 4 opens the item
-    ''' search. No selection opens nothing.
+    ''' Opens the entry chosen in ComboBox1. Items 0 to 3 show reports, item 4 opens the item
+    ''' search and item 5 the customer search. No selection opens nothing.
     ''' </summary>
     Sub AbrirFormEjecucion()
         Dim frminforme As New Informe
@@ -64,6 +64,11 @@ Public Class Form1
             items.CONN = connexion
             items.Company = CompanyTxT
             items.Show()
+        End If
+        If ComboBox1.SelectedIndex = 5 Then
+            sups.CONN = connexion
+            sups.Company = CompanyTxT
+            sups.Show()
         End If
     End Sub
 
@@ -245,8 +250,20 @@ Public Class Form1
         End If
     End Sub
 
+    ''' <summary>
+    ''' Hands a web address or a document to the desktop's opener. Mono's Process.Start finds
+    ''' xdg-open for them but never runs it, so on Unix xdg-open is started by name.
+    ''' </summary>
+    Private Sub AbrirEnEscritorio(ByVal strDestino As String)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            System.Diagnostics.Process.Start("xdg-open", """" & strDestino & """")
+        Else
+            System.Diagnostics.Process.Start(strDestino)
+        End If
+    End Sub
+
     Private Sub LinkLabel3_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
-        System.Diagnostics.Process.Start("http://www.vendor-site.example")
+        AbrirEnEscritorio("http://www.vendor-site.example")
     End Sub
 
     Private Sub LinkLabel2_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
@@ -261,7 +278,7 @@ Public Class Form1
     Private Sub LinkLabel2_LinkClicked_1(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel2.LinkClicked
         ' The relative file name is resolved against the current working directory and opened with
         ' its associated program.
-        System.Diagnostics.Process.Start("Manual Simplify-doc360.pdf")
+        AbrirEnEscritorio("Manual Simplify-doc360.pdf")
     End Sub
 
     Private Sub Label6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label6.Click
@@ -269,6 +286,6 @@ Public Class Form1
     End Sub
 
     Private Sub LinkLabel3_LinkClicked_1(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel3.LinkClicked
-        System.Diagnostics.Process.Start("http://www.vendor-site.example")
+        AbrirEnEscritorio("http://www.vendor-site.example")
     End Sub
 End Class
