@@ -6,6 +6,24 @@ Namespace Global.BaseForms
     Public Delegate Function SQLWhereClauseBuilder(ByVal strField As String, ByVal strComparison As String, ByVal strValue As String, ByVal blnOperator As Boolean) As String
 
     ''' <summary>
+    ''' The results grid. Expand(-1) expands every row, as the forms ask after each search: Mono's
+    ''' DataGrid takes -1 for a row number and fails.
+    ''' </summary>
+    Public Class ResultsGrid
+        Inherits DataGrid
+
+        Public Shadows Sub Expand(ByVal row As Integer)
+            If row <> -1 Then
+                MyBase.Expand(row)
+                Exit Sub
+            End If
+            For i As Integer = 0 To BindingContext(DataSource, DataMember).Count - 1
+                MyBase.Expand(i)
+            Next
+        End Sub
+    End Class
+
+    ''' <summary>
     ''' Base of the search forms: six rows of criteria (label, comparison, value), the search-method
     ''' list, the search and clear buttons and the results grid.
     ''' </summary>
