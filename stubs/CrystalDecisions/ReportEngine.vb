@@ -102,6 +102,7 @@ Namespace CrystalDecisions.Windows.Forms
         Public Sub New()
             txtReport.Multiline = True
             txtReport.ReadOnly = True
+            txtReport.TabStop = False
             txtReport.ScrollBars = ScrollBars.Both
             txtReport.WordWrap = False
             txtReport.Font = New System.Drawing.Font(System.Drawing.FontFamily.GenericMonospace, 9)
