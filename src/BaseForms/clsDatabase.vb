@@ -48,12 +48,7 @@ Namespace Global.BaseForms
         ''' Runs strSQL and returns its rows in the table "Results".
         ''' </summary>
         Public Function LoadSearchDataSet(ByVal strConnection As String, ByVal strSQL As String) As DataSet
-            Dim dsSearch As New DataSet
-            Using cnSearch As New SqlConnection(strConnection)
-                Dim daSearch As New SqlDataAdapter(strSQL, cnSearch)
-                daSearch.Fill(dsSearch, "Results")
-            End Using
-            Return dsSearch
+            Return PopulateDataSetTable(strConnection, "Results", strSQL, False, New DataSet)
         End Function
 
         ''' <summary>
