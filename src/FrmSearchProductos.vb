@@ -260,7 +260,8 @@ Public Class frmSearchProductos
         dHastaCampo = dFiltroHasta
         Do While dr.Read()
             'Hacemos un SUM de ya movimientos hasta la fecha inicio.
-            StrComp = " AND [Posting Date] < '" & dFiltroDesde & "'"
+            'Las fechas van en ISO 8601 ("s"), que SQL Server lee igual con cualquier idioma o formato de fecha.
+            StrComp = " AND [Posting Date] < '" & dFiltroDesde.ToString("s") & "'"
             Dim MovAntes As Decimal
             MovAntes = LeerMovimientos(dr.GetString(0).ToString, StrComp) * -1
 
@@ -273,9 +274,9 @@ Public Class frmSearchProductos
                 Dim MovanioAct As Decimal
                 Dim cadEvolucion As String = ""
                 dFinMes = dFiltroDesde.AddMonths(1)
-                StrComp = " AND [Posting Date] >= '" & dFiltroDesde.AddYears(-1) & "' AND [Posting Date] < '" & dFinMes.AddYears(-1) & "'"
+                StrComp = " AND [Posting Date] >= '" & dFiltroDesde.AddYears(-1).ToString("s") & "' AND [Posting Date] < '" & dFinMes.AddYears(-1).ToString("s") & "'"
                 MovanioAnt = LeerMovimientos(dr.GetString(0), StrComp)
-                StrComp = " AND [Posting Date] >= '" & dFiltroDesde & "' AND [Posting Date] < '" & dFinMes & "'"
+                StrComp = " AND [Posting Date] >= '" & dFiltroDesde.ToString("s") & "' AND [Posting Date] < '" & dFinMes.ToString("s") & "'"
                 MovanioAct = LeerMovimientos(dr.GetString(0), StrComp)
                 cadEvolucion = ""
                 If MovanioAct < MovanioAnt Then

@@ -120,6 +120,8 @@ Public Class frmSearchMovProductos
             Dim clsSearch As New clsDatabase
             Dim strSQLStatement As String = ""
             strSQLStatement = BuildSQLStatement()
+            ' Nothing means BuildSQLStatement has already reported what was wrong.
+            If strSQLStatement Is Nothing Then Exit Sub
             dsResults = clsSearch.LoadSearchDataSet(CONN, strSQLStatement)
             dgdResults.DataSource = dsResults
 
@@ -157,6 +159,7 @@ Public Class frmSearchMovProductos
         ' Both inserts run in one transaction, so either both are committed or the Catch rolls
         ' back both.
         tx = sqlCon.BeginTransaction()
+        comCommand.Transaction = tx
         Try
             strSQL = "INSERT INTO Suppliers (ProductId, ProductName) Values(10000, 'Test') "
             comCommand.CommandText = strSQL
@@ -237,13 +240,16 @@ Public Class frmSearchMovProductos
         sqlConn.Open()
 
 
-        If strWhereCriteriaSuppliers <> "" Then
+        ' A copy of the Customer filter is rewritten, so that LoadDataSetTmp reads it unchanged
+        ' the next time.
+        Dim strFiltroClientes As String = strWhereCriteriaSuppliers
+        If strFiltroClientes <> "" Then
             ' The Customer filter is appended after the ledger query's own WHERE, so its keyword
             ' becomes AND.
-            strWhereCriteriaSuppliers = strWhereCriteriaSuppliers.Replace(" WHERE ", " AND ")
+            strFiltroClientes = strFiltroClientes.Replace(" WHERE ", " AND ")
             ' The customer number column is No_ in Customer and [Customer No_] in the ledger
             ' table.
-            strWhereCriteriaSuppliers = strWhereCriteriaSuppliers.Replace("[No_]", "[Customer No_]")
+            strFiltroClientes = strFiltroClientes.Replace("[No_]", "[Customer No_]")
         End If
         If strWhereCriteriaProducts <> "" Then
             strWhereCriteriaProducts = strWhereCriteriaProducts.Replace(" WHERE ", " AND ")
@@ -254,7 +260,7 @@ Public Class frmSearchMovProductos
         ' Only entries with a negative amount and these type codes are read, so every bucket total
         ' is zero or negative. ORDER BY groups each customer's entries together for the loop.
         strWhere = " SELECT [Customer No_], [Posting Date], [Initial Entry Due Date],[Amount (LCY)], [Document Type], [Entry Type] FROM [" & Company & "$Detailed Cust_ Ledg_ Entry] " & _
-        "WHERE ([Amount (LCY)] < 0) AND ([Document Type] = 1) AND ([Entry Type] = 2)" & strWhereCriteriaSuppliers & strWhereCriteriaProducts & " ORDER BY [Customer No_]"
+        "WHERE ([Amount (LCY)] < 0) AND ([Document Type] = 1) AND ([Entry Type] = 2)" & strFiltroClientes & strWhereCriteriaProducts & " ORDER BY [Customer No_]"
         MsgBox("FILTRO DEL DATAREADER: " + strWhere)
         Dim dr As SqlClient.SqlDataReader = objData.LoadSearchDataReader(sqlConn, strWhere)
         Dim primaryKeyColumns(1) As DataColumn

@@ -195,6 +195,7 @@ Public Class frmSearchProducts
         cmd.Connection.Open()
 
         objTransaction = cnn.BeginTransaction()
+        cmd.Transaction = objTransaction
 
         Try
 
@@ -325,14 +326,16 @@ Public Class frmSearchProducts
         CNN.Open()
 
         'Convertimos los criterios de búsqueda acumulados en strWhereCriteriaSuppliers en condiciones adicionales
-        If strWhereCriteriaSuppliers <> "" Then
+        Dim strFiltroClientes As String = strWhereCriteriaSuppliers
+        If strFiltroClientes <> "" Then
             ' The stored criteria begin with " WHERE ". They are turned into " AND " so they can
-            ' be appended to the fixed WHERE of the ledger query. The change is saved back into
-            ' the fields themselves.
-            strWhereCriteriaSuppliers = strWhereCriteriaSuppliers.Replace(" WHERE ", " AND ")
+            ' be appended to the fixed WHERE of the ledger query. The customer filter is changed
+            ' in a copy, which LoadDataSetTmp never reads; the date filter is saved back into its
+            ' field.
+            strFiltroClientes = strFiltroClientes.Replace(" WHERE ", " AND ")
             ' The customer filter was written against [No_] of the Customer table. The ledger
             ' entry table names that column [Customer No_].
-            strWhereCriteriaSuppliers = strWhereCriteriaSuppliers.Replace("[No_]", "[Customer No_]")
+            strFiltroClientes = strFiltroClientes.Replace("[No_]", "[Customer No_]")
         End If
 
         If strWhereCriteriaProducts <> "" Then
@@ -342,7 +345,7 @@ Public Class frmSearchProducts
         ' ORDER BY [Customer No_] is required. The loop looks up a customer row only when the
         ' number changes. The Replace doubles any ] in the company name so the bracketed table
         ' name stays valid.
-        strFiltro = " SELECT [Customer No_], [Posting Date], [Initial Entry Due Date],[Amount (LCY)], [Document Type], [Entry Type] FROM [" & Replace(Company, "]", "]]") & "$Detailed Cust_ Ledg_ Entry] WHERE ([Amount (LCY)] < 0) AND ([Document Type] = 1) AND ([Entry Type] = 2)" & strWhereCriteriaSuppliers & strWhereCriteriaProducts & " ORDER BY [Customer No_]"
+        strFiltro = " SELECT [Customer No_], [Posting Date], [Initial Entry Due Date],[Amount (LCY)], [Document Type], [Entry Type] FROM [" & Replace(Company, "]", "]]") & "$Detailed Cust_ Ledg_ Entry] WHERE ([Amount (LCY)] < 0) AND ([Document Type] = 1) AND ([Entry Type] = 2)" & strFiltroClientes & strWhereCriteriaProducts & " ORDER BY [Customer No_]"
 
         MsgBox("FILTRO DEL DATAREADER: " & strFiltro)
         'utilizando SqlDataReader

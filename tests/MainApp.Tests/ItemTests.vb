@@ -88,6 +88,18 @@ Public Class ItemTests
             "I1" & vbTab & "Bicicleta" & vbTab & "01/03/2024 0:00:00" & vbTab & "3" & vbTab & "4" & vbTab & " Creciente ",
             "I1" & vbTab & "Bicicleta" & vbTab & "01/04/2024 0:00:00" & vbTab & "1" & vbTab & "5" & vbTab & " Creciente ", ""}).Replace(vbCrLf, Environment.NewLine),
             ReportText(Opened(Of Informe)()))
+
+        ' The same months from a client whose dates are written month first.
+        Dim mat As Func(Of Object()()) = Function() CType(Opened(Of Informe)().CrystalReportViewer1.ReportSource, CrystalReport2).DataSource.Tables("Mat").Select().Select(Function(r) r.ItemArray).ToArray()
+        Dim spanish As Object()() = mat()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Try
+            Click(items.Btn_Informe)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Assert.Equal(spanish, mat())
     End Sub
 
     <Fact>
