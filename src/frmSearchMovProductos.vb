@@ -238,90 +238,93 @@ Public Class frmSearchMovProductos
         Dim sqlConn As New System.Data.SqlClient.SqlConnection(CONN)
         Dim strCliente As String = " "
         sqlConn.Open()
+        Try
 
 
-        ' A copy of the Customer filter is rewritten, so that LoadDataSetTmp reads it unchanged
-        ' the next time.
-        Dim strFiltroClientes As String = strWhereCriteriaSuppliers
-        If strFiltroClientes <> "" Then
-            ' The Customer filter is appended after the ledger query's own WHERE, so its keyword
-            ' becomes AND.
-            strFiltroClientes = strFiltroClientes.Replace(" WHERE ", " AND ")
-            ' The customer number column is No_ in Customer and [Customer No_] in the ledger
-            ' table.
-            strFiltroClientes = strFiltroClientes.Replace("[No_]", "[Customer No_]")
-        End If
-        If strWhereCriteriaProducts <> "" Then
-            strWhereCriteriaProducts = strWhereCriteriaProducts.Replace(" WHERE ", " AND ")
+            ' A copy of the Customer filter is rewritten, so that LoadDataSetTmp reads it unchanged
+            ' the next time.
+            Dim strFiltroClientes As String = strWhereCriteriaSuppliers
+            If strFiltroClientes <> "" Then
+                ' The Customer filter is appended after the ledger query's own WHERE, so its keyword
+                ' becomes AND.
+                strFiltroClientes = strFiltroClientes.Replace(" WHERE ", " AND ")
+                ' The customer number column is No_ in Customer and [Customer No_] in the ledger
+                ' table.
+                strFiltroClientes = strFiltroClientes.Replace("[No_]", "[Customer No_]")
+            End If
+            If strWhereCriteriaProducts <> "" Then
+                strWhereCriteriaProducts = strWhereCriteriaProducts.Replace(" WHERE ", " AND ")
 
-        End If
-
-        Dim NumDias As Long
-        ' Only entries with a negative amount and these type codes are read, so every bucket total
-        ' is zero or negative. ORDER BY groups each customer's entries together for the loop.
-        strWhere = " SELECT [Customer No_], [Posting Date], [Initial Entry Due Date],[Amount (LCY)], [Document Type], [Entry Type] FROM [" & Company & "$Detailed Cust_ Ledg_ Entry] " & _
-        "WHERE ([Amount (LCY)] < 0) AND ([Document Type] = 1) AND ([Entry Type] = 2)" & strFiltroClientes & strWhereCriteriaProducts & " ORDER BY [Customer No_]"
-        MsgBox("FILTRO DEL DATAREADER: " + strWhere)
-        Dim dr As SqlClient.SqlDataReader = objData.LoadSearchDataReader(sqlConn, strWhere)
-        Dim primaryKeyColumns(1) As DataColumn
-        primaryKeyColumns(0) = dsDataTmp.Tables("Clientes").Columns("No_")
-        ' The key on No_ is what lets Rows.Find look customers up by number.
-        dsDataTmp.Tables("Clientes").PrimaryKey = primaryKeyColumns
-        While dr.Read()
-            ' Because rows arrive ordered by customer, Find runs once per customer. If a customer
-            ' number is not in the table, Find gives Nothing and its entries are skipped.
-            If strCliente <> dr.GetString(0) Then
-                strCliente = dr.GetString(0)
-                drRow = dsDataTmp.Tables("Clientes").Rows.Find(strCliente)
             End If
 
-            If Not drRow Is Nothing Then
-                ' Days from the due date to the posting date. For example, due 2024-01-10 and
-                ' posted 2024-02-20 gives 41, which lands in Entre30y60.
-                NumDias = DateDiff(DateInterval.Day, dr.GetDateTime(2), dr.GetDateTime(1))
+            Dim NumDias As Long
+            ' Only entries with a negative amount and these type codes are read, so every bucket total
+            ' is zero or negative. ORDER BY groups each customer's entries together for the loop.
+            strWhere = " SELECT [Customer No_], [Posting Date], [Initial Entry Due Date],[Amount (LCY)], [Document Type], [Entry Type] FROM [" & Company & "$Detailed Cust_ Ledg_ Entry] " & _
+            "WHERE ([Amount (LCY)] < 0) AND ([Document Type] = 1) AND ([Entry Type] = 2)" & strFiltroClientes & strWhereCriteriaProducts & " ORDER BY [Customer No_]"
+            MsgBox("FILTRO DEL DATAREADER: " + strWhere)
+            Dim dr As SqlClient.SqlDataReader = objData.LoadSearchDataReader(sqlConn, strWhere)
+            Dim primaryKeyColumns(1) As DataColumn
+            primaryKeyColumns(0) = dsDataTmp.Tables("Clientes").Columns("No_")
+            ' The key on No_ is what lets Rows.Find look customers up by number.
+            dsDataTmp.Tables("Clientes").PrimaryKey = primaryKeyColumns
+            While dr.Read()
+                ' Because rows arrive ordered by customer, Find runs once per customer. If a customer
+                ' number is not in the table, Find gives Nothing and its entries are skipped.
+                If strCliente <> dr.GetString(0) Then
+                    strCliente = dr.GetString(0)
+                    drRow = dsDataTmp.Tables("Clientes").Rows.Find(strCliente)
+                End If
 
-                ' Indexes follow the column order: No_ 0, Name 1, then the five buckets as added
-                ' (2-6). Zero, negative, or above 10000 days all fall to EnFecha.
-                Select Case NumDias
-                    Case 91 To 10000
+                If Not drRow Is Nothing Then
+                    ' Days from the due date to the posting date. For example, due 2024-01-10 and
+                    ' posted 2024-02-20 gives 41, which lands in Entre30y60.
+                    NumDias = DateDiff(DateInterval.Day, dr.GetDateTime(2), dr.GetDateTime(1))
 
-                        drRow(6) += dr.GetDecimal(3)
+                    ' Indexes follow the column order: No_ 0, Name 1, then the five buckets as added
+                    ' (2-6). Zero, negative, or above 10000 days all fall to EnFecha.
+                    Select Case NumDias
+                        Case 91 To 10000
 
-                    Case 61 To 90
+                            drRow(6) += dr.GetDecimal(3)
 
-                        drRow(5) += dr.GetDecimal(3)
+                        Case 61 To 90
 
-                    Case 31 To 60
-                        drRow(4) += (dr.GetDecimal(3))
-                    Case 1 To 30
-                        drRow(3) += (dr.GetDecimal(3))
-                    Case Else
-                        drRow(2) += (dr.GetDecimal(3))
+                            drRow(5) += dr.GetDecimal(3)
 
-                End Select
-            End If
-        End While
+                        Case 31 To 60
+                            drRow(4) += (dr.GetDecimal(3))
+                        Case 1 To 30
+                            drRow(3) += (dr.GetDecimal(3))
+                        Case Else
+                            drRow(2) += (dr.GetDecimal(3))
 
-        ' Writes each customer's bucket totals to the console before the report is shown.
-        For Each drRow In dsDataTmp.Tables("Clientes").Rows
-            Dim s As String
-            s = "Cliente: " & drRow("No_").ToString
-            s = s & "  En fecha: "
-            s = s & drRow("Enfecha").ToString
-            s = s & "  De 0 a 30: "
-            s = s & drRow("Entre1y30").ToString
+                    End Select
+                End If
+            End While
 
-            s = s & "  De 31 a 60: "
-            s = s & drRow("Entre30y60").ToString
-            s = s & "  De 60 a 90: "
-            s = s & drRow("Entre60y90").ToString
-            s = s & "  Más de 90: "
-            s = s & drRow("Masde90").ToString
-            Console.WriteLine(s)
+            ' Writes each customer's bucket totals to the console before the report is shown.
+            For Each drRow In dsDataTmp.Tables("Clientes").Rows
+                Dim s As String
+                s = "Cliente: " & drRow("No_").ToString
+                s = s & "  En fecha: "
+                s = s & drRow("Enfecha").ToString
+                s = s & "  De 0 a 30: "
+                s = s & drRow("Entre1y30").ToString
 
-        Next
-        dr.Close()
-        sqlConn.Close()
+                s = s & "  De 31 a 60: "
+                s = s & drRow("Entre30y60").ToString
+                s = s & "  De 60 a 90: "
+                s = s & drRow("Entre60y90").ToString
+                s = s & "  Más de 90: "
+                s = s & drRow("Masde90").ToString
+                Console.WriteLine(s)
+
+            Next
+            dr.Close()
+        Finally
+            sqlConn.Close()
+        End Try
         Dim InformeSimplificadoCobros As New Informe
         Dim CrystalReport As New CrystalReport1
         ' The report is bound to the whole DataSet, including the Clientes table with the aging

@@ -324,90 +324,93 @@ Public Class frmSearchProducts
 
         strCliente = " "
         CNN.Open()
+        Try
 
-        'Convertimos los criterios de búsqueda acumulados en strWhereCriteriaSuppliers en condiciones adicionales
-        Dim strFiltroClientes As String = strWhereCriteriaSuppliers
-        If strFiltroClientes <> "" Then
-            ' The stored criteria begin with " WHERE ". They are turned into " AND " so they can
-            ' be appended to the fixed WHERE of the ledger query. The customer filter is changed
-            ' in a copy, which LoadDataSetTmp never reads; the date filter is saved back into its
-            ' field.
-            strFiltroClientes = strFiltroClientes.Replace(" WHERE ", " AND ")
-            ' The customer filter was written against [No_] of the Customer table. The ledger
-            ' entry table names that column [Customer No_].
-            strFiltroClientes = strFiltroClientes.Replace("[No_]", "[Customer No_]")
-        End If
-
-        If strWhereCriteriaProducts <> "" Then
-            strWhereCriteriaProducts = strWhereCriteriaProducts.Replace(" WHERE ", " AND ")
-        End If
-
-        ' ORDER BY [Customer No_] is required. The loop looks up a customer row only when the
-        ' number changes. The Replace doubles any ] in the company name so the bracketed table
-        ' name stays valid.
-        strFiltro = " SELECT [Customer No_], [Posting Date], [Initial Entry Due Date],[Amount (LCY)], [Document Type], [Entry Type] FROM [" & Replace(Company, "]", "]]") & "$Detailed Cust_ Ledg_ Entry] WHERE ([Amount (LCY)] < 0) AND ([Document Type] = 1) AND ([Entry Type] = 2)" & strFiltroClientes & strWhereCriteriaProducts & " ORDER BY [Customer No_]"
-
-        MsgBox("FILTRO DEL DATAREADER: " & strFiltro)
-        'utilizando SqlDataReader
-        dr = objDB.LoadSearchDataReader(CNN, strFiltro)
-
-        ReDim parentCol(1)
-        parentCol(0) = dsDataTmp.Tables("Clientes").Columns("No_")
-        dsDataTmp.Tables("Clientes").PrimaryKey = parentCol
-
-
-        While dr.Read()
-
-            ' strCliente starts as " ", so the first row always triggers a lookup. Rows whose
-            ' customer is not in Clientes leave dsRowFound as Nothing and are skipped.
-            If strCliente <> dr.GetString(0) Then
-                strCliente = dr.GetString(0)
-                dsRowFound = dsDataTmp.Tables("Clientes").Rows.Find(strCliente)
+            'Convertimos los criterios de búsqueda acumulados en strWhereCriteriaSuppliers en condiciones adicionales
+            Dim strFiltroClientes As String = strWhereCriteriaSuppliers
+            If strFiltroClientes <> "" Then
+                ' The stored criteria begin with " WHERE ". They are turned into " AND " so they can
+                ' be appended to the fixed WHERE of the ledger query. The customer filter is changed
+                ' in a copy, which LoadDataSetTmp never reads; the date filter is saved back into its
+                ' field.
+                strFiltroClientes = strFiltroClientes.Replace(" WHERE ", " AND ")
+                ' The customer filter was written against [No_] of the Customer table. The ledger
+                ' entry table names that column [Customer No_].
+                strFiltroClientes = strFiltroClientes.Replace("[No_]", "[Customer No_]")
             End If
 
-            If Not (dsRowFound Is Nothing) Then
-                ' nDias counts the days from [Initial Entry Due Date] to [Posting Date]. For
-                ' example, due 10-01-2004 and posted 20-02-2004 gives 41, which lands in column 4
-                ' (Entre30y60). Zero or a negative count means paid on or before the due date and
-                ' goes to column 2 (EnFecha).
-                nDias = DateDiff(DateInterval.Day, dr.GetDateTime(2), dr.GetDateTime(1))
-                Select Case nDias
-                    Case 91 To 10000
-                        ' The query keeps only negative [Amount (LCY)], so every bucket total is
-                        ' zero or negative.
-                        dsRowFound(6) = dsRowFound(6) + dr.GetDecimal(3)
-                    Case 61 To 90
-                        dsRowFound(5) = dsRowFound(5) + dr.GetDecimal(3)
-                    Case 31 To 60
-                        dsRowFound(4) = dsRowFound(4) + dr.GetDecimal(3)
-                    Case 1 To 30
-                        dsRowFound(3) = dsRowFound(3) + dr.GetDecimal(3)
-                    Case Else
-                        dsRowFound(2) = dsRowFound(2) + dr.GetDecimal(3)
-                End Select
+            If strWhereCriteriaProducts <> "" Then
+                strWhereCriteriaProducts = strWhereCriteriaProducts.Replace(" WHERE ", " AND ")
             End If
 
-        End While
+            ' ORDER BY [Customer No_] is required. The loop looks up a customer row only when the
+            ' number changes. The Replace doubles any ] in the company name so the bracketed table
+            ' name stays valid.
+            strFiltro = " SELECT [Customer No_], [Posting Date], [Initial Entry Due Date],[Amount (LCY)], [Document Type], [Entry Type] FROM [" & Replace(Company, "]", "]]") & "$Detailed Cust_ Ledg_ Entry] WHERE ([Amount (LCY)] < 0) AND ([Document Type] = 1) AND ([Entry Type] = 2)" & strFiltroClientes & strWhereCriteriaProducts & " ORDER BY [Customer No_]"
 
-        'Para comprobar que tenemos los datos correctos
-        For Each dsRowFound In dsDataTmp.Tables("Clientes").Rows
-            stb = "Cliente: " & dsRowFound("No_").ToString()
-            stb &= "  En fecha: "
-            ' DataRow column lookup by name ignores case, so "Enfecha" reaches the EnFecha column.
-            stb &= dsRowFound("Enfecha").ToString()
-            stb &= "  De 0 a 30: "
-            stb &= dsRowFound("Entre1y30").ToString()
-            stb &= "  De 31 a 60: "
-            stb &= dsRowFound("Entre30y60").ToString()
-            stb &= "  De 60 a 90: "
-            stb &= dsRowFound("Entre60y90").ToString()
-            stb &= "  Más de 90: "
-            stb &= dsRowFound("Masde90").ToString()
-            Console.WriteLine(stb)
-        Next
+            MsgBox("FILTRO DEL DATAREADER: " & strFiltro)
+            'utilizando SqlDataReader
+            dr = objDB.LoadSearchDataReader(CNN, strFiltro)
 
-        dr.Close()
-        CNN.Close()
+            ReDim parentCol(1)
+            parentCol(0) = dsDataTmp.Tables("Clientes").Columns("No_")
+            dsDataTmp.Tables("Clientes").PrimaryKey = parentCol
+
+
+            While dr.Read()
+
+                ' strCliente starts as " ", so the first row always triggers a lookup. Rows whose
+                ' customer is not in Clientes leave dsRowFound as Nothing and are skipped.
+                If strCliente <> dr.GetString(0) Then
+                    strCliente = dr.GetString(0)
+                    dsRowFound = dsDataTmp.Tables("Clientes").Rows.Find(strCliente)
+                End If
+
+                If Not (dsRowFound Is Nothing) Then
+                    ' nDias counts the days from [Initial Entry Due Date] to [Posting Date]. For
+                    ' example, due 10-01-2004 and posted 20-02-2004 gives 41, which lands in column 4
+                    ' (Entre30y60). Zero or a negative count means paid on or before the due date and
+                    ' goes to column 2 (EnFecha).
+                    nDias = DateDiff(DateInterval.Day, dr.GetDateTime(2), dr.GetDateTime(1))
+                    Select Case nDias
+                        Case 91 To 10000
+                            ' The query keeps only negative [Amount (LCY)], so every bucket total is
+                            ' zero or negative.
+                            dsRowFound(6) = dsRowFound(6) + dr.GetDecimal(3)
+                        Case 61 To 90
+                            dsRowFound(5) = dsRowFound(5) + dr.GetDecimal(3)
+                        Case 31 To 60
+                            dsRowFound(4) = dsRowFound(4) + dr.GetDecimal(3)
+                        Case 1 To 30
+                            dsRowFound(3) = dsRowFound(3) + dr.GetDecimal(3)
+                        Case Else
+                            dsRowFound(2) = dsRowFound(2) + dr.GetDecimal(3)
+                    End Select
+                End If
+
+            End While
+
+            'Para comprobar que tenemos los datos correctos
+            For Each dsRowFound In dsDataTmp.Tables("Clientes").Rows
+                stb = "Cliente: " & dsRowFound("No_").ToString()
+                stb &= "  En fecha: "
+                ' DataRow column lookup by name ignores case, so "Enfecha" reaches the EnFecha column.
+                stb &= dsRowFound("Enfecha").ToString()
+                stb &= "  De 0 a 30: "
+                stb &= dsRowFound("Entre1y30").ToString()
+                stb &= "  De 31 a 60: "
+                stb &= dsRowFound("Entre30y60").ToString()
+                stb &= "  De 60 a 90: "
+                stb &= dsRowFound("Entre60y90").ToString()
+                stb &= "  Más de 90: "
+                stb &= dsRowFound("Masde90").ToString()
+                Console.WriteLine(stb)
+            Next
+
+            dr.Close()
+        Finally
+            CNN.Close()
+        End Try
 
         frmInforme = New Informe
         rptDocument = New CrystalReport1

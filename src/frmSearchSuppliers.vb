@@ -246,53 +246,56 @@ Public Class frmSearchSuppliers
         Actual = " "
 
         cnSQL.Open()
+        Try
 
-        If strWhereCriteriaSuppliers <> "" Then
-            strWhereCriteriaSuppliers = strWhereCriteriaSuppliers.Replace(" WHERE ", " AND ")
-            strWhereCriteriaSuppliers = strWhereCriteriaSuppliers.Replace("[No_]", "[Customer No_]")
-        End If
-        If strWhereCriteriaProducts <> "" Then
-            strWhereCriteriaProducts = strWhereCriteriaProducts.Replace(" WHERE ", " AND ")
-        End If
-
-        SQLstring = " SELECT [Customer No_], [Posting Date], [Initial Entry Due Date],[Amount (LCY)], [Document Type], [Entry Type] FROM [" & Company & "$Detailed Cust_ Ledg_ Entry] WHERE ([Amount (LCY)] < 0) AND ([Document Type] = 1) AND ([Entry Type] = 2)" & strWhereCriteriaSuppliers + strWhereCriteriaProducts & " ORDER BY [Customer No_]"
-        dr = objDatabase.LoadSearchDataReader(cnSQL, SQLstring)
-
-        'set the primary key for the table - this will increase performace at little cost
-        dcKeysTmp(0) = dsDataTmp.Tables("Suppliers").Columns("No_")
-        dsDataTmp.Tables("Suppliers").PrimaryKey = dcKeysTmp
-
-        'go through the datareader rows
-        While dr.Read
-            If Actual <> dr.GetString(0) Then
-                Actual = dr.GetString(0)
-                row = dsDataTmp.Tables("Suppliers").Rows.Find(Actual)
+            If strWhereCriteriaSuppliers <> "" Then
+                strWhereCriteriaSuppliers = strWhereCriteriaSuppliers.Replace(" WHERE ", " AND ")
+                strWhereCriteriaSuppliers = strWhereCriteriaSuppliers.Replace("[No_]", "[Customer No_]")
             End If
-            'if record found in dataset, then update; else, move to the next record in the data reader
-            If Not row Is Nothing Then
-                'Calculate the days difference between the Posting Date and the Initial Entry Due Date
-                Dif = DateDiff(DateInterval.Day, dr.GetDateTime(2), dr.GetDateTime(1))
-                'record found in dataset, then update
-
-
-                Select Case Dif
-                    Case 91 To 10000
-                        row(6) = row(6) + dr.GetDecimal(3)
-                    Case 61 To 90
-                        row(5) = row(5) + dr.GetDecimal(3)
-                    Case 31 To 60
-                        row(4) = row(4) + dr.GetDecimal(3)
-                    Case 1 To 30
-                        row(3) = row(3) + dr.GetDecimal(3)
-                    Case Else
-                        row(2) = row(2) + dr.GetDecimal(3)
-                End Select
-                '-------------------- Ends customer ledger -------------------
+            If strWhereCriteriaProducts <> "" Then
+                strWhereCriteriaProducts = strWhereCriteriaProducts.Replace(" WHERE ", " AND ")
             End If
-        End While
 
-        dr.Close()
-        cnSQL.Close()
+            SQLstring = " SELECT [Customer No_], [Posting Date], [Initial Entry Due Date],[Amount (LCY)], [Document Type], [Entry Type] FROM [" & Company & "$Detailed Cust_ Ledg_ Entry] WHERE ([Amount (LCY)] < 0) AND ([Document Type] = 1) AND ([Entry Type] = 2)" & strWhereCriteriaSuppliers + strWhereCriteriaProducts & " ORDER BY [Customer No_]"
+            dr = objDatabase.LoadSearchDataReader(cnSQL, SQLstring)
+
+            'set the primary key for the table - this will increase performace at little cost
+            dcKeysTmp(0) = dsDataTmp.Tables("Suppliers").Columns("No_")
+            dsDataTmp.Tables("Suppliers").PrimaryKey = dcKeysTmp
+
+            'go through the datareader rows
+            While dr.Read
+                If Actual <> dr.GetString(0) Then
+                    Actual = dr.GetString(0)
+                    row = dsDataTmp.Tables("Suppliers").Rows.Find(Actual)
+                End If
+                'if record found in dataset, then update; else, move to the next record in the data reader
+                If Not row Is Nothing Then
+                    'Calculate the days difference between the Posting Date and the Initial Entry Due Date
+                    Dif = DateDiff(DateInterval.Day, dr.GetDateTime(2), dr.GetDateTime(1))
+                    'record found in dataset, then update
+
+
+                    Select Case Dif
+                        Case 91 To 10000
+                            row(6) = row(6) + dr.GetDecimal(3)
+                        Case 61 To 90
+                            row(5) = row(5) + dr.GetDecimal(3)
+                        Case 31 To 60
+                            row(4) = row(4) + dr.GetDecimal(3)
+                        Case 1 To 30
+                            row(3) = row(3) + dr.GetDecimal(3)
+                        Case Else
+                            row(2) = row(2) + dr.GetDecimal(3)
+                    End Select
+                    '-------------------- Ends customer ledger -------------------
+                End If
+            End While
+
+            dr.Close()
+        Finally
+            cnSQL.Close()
+        End Try
         frm = New Informe()
         oRpt = New CrystalReport1()
         oRpt.SetDataSource(dsDataTmp)
