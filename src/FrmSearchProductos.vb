@@ -40,7 +40,7 @@ Public Class frmSearchProductos
         End Select
     End Sub
 
-    Private Sub frmSearchSuppliers_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmSearchProductos_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             Opciones()
             Me.Text = "Productos"

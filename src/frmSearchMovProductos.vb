@@ -41,7 +41,7 @@ Public Class frmSearchMovProductos
             UnhandledExceptionHandler()
         End Try
     End Sub
-    Private Sub frmSearchProducts_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmSearchMovProductos_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             Me.Text = "Movimientos de productos"
             ' Only criteria 1 and 2 are used, both for the date range.
