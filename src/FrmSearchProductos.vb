@@ -249,7 +249,7 @@ Public Class frmSearchProductos
             dFiltroDesde = frmProducts.FiltroDesde
             dFiltroHasta = frmProducts.FiltroHasta
         End If
-        If dFiltroDesde = CDate("01/01/0001") Or dFiltroHasta = CDate("01/01/0001") Then
+        If dFiltroDesde = Date.MinValue Or dFiltroHasta = Date.MinValue Then
             dFiltroDesde = CDate("01/01/2003")
             dFiltroHasta = CDate("31/12/2003")
         End If
@@ -263,7 +263,7 @@ Public Class frmSearchProductos
             'Las fechas van en ISO 8601 ("s"), que SQL Server lee igual con cualquier idioma o formato de fecha.
             StrComp = " AND [Posting Date] < '" & dFiltroDesde.ToString("s") & "'"
             Dim MovAntes As Decimal
-            MovAntes = LeerMovimientos(dr.GetString(0).ToString, StrComp) * -1
+            MovAntes = LeerMovimientos(dr.GetString(0), StrComp) * -1
 
 
             'Registro para referencia.

@@ -91,7 +91,7 @@ Public Class frmSearchMovProductos
                 ' Re-formatting from the parsed Date makes the value passed on always a real
                 ' calendar date in yyyy-MM-dd form.
                 FechaDesde = FechaValida.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture)
-                Me.FiltroDesde1 = FechaDesde.ToString
+                Me.FiltroDesde1 = FechaDesde
                 ' Both bounds apply to [Posting Date]. Each bound takes the condition text from
                 ' its own combo box, and the two share strWhere and blnFirstCriteria.
                 CheckSearchCriteria(True, cboCriteria1.Text, FechaDesde, "([Posting Date]", strWhere, blnFirstCriteria, True, AddressOf clsSearch.BuildSQLWhereClause)
@@ -102,7 +102,7 @@ Public Class frmSearchMovProductos
                     Throw New FormatException("Fecha registro no válida.")
                 End If
                 FechaHasta = FechaValida.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture)
-                Me.FiltroHasta1 = FechaHasta.ToString
+                Me.FiltroHasta1 = FechaHasta
                 CheckSearchCriteria(True, cboCriteria2.Text, FechaHasta, "([Posting Date]", strWhere, blnFirstCriteria, True, AddressOf clsSearch.BuildSQLWhereClause)
             End If
             strSQL = strSQL2 & strWhere

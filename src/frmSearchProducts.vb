@@ -94,11 +94,11 @@ Public Class frmSearchProducts
                 ' The box holds six digits as DDMMYY, and the century is fixed at 20. For example,
                 ' "150304" becomes "2004-03-15". Text with any non-digit adds no date condition.
                 strFiltro = "20" & Mid(Me.txtCriteria1.Text, 5, 2) & "-" & Mid(Me.txtCriteria1.Text, 3, 2) & "-" & Mid(Me.txtCriteria1.Text, 1, 2)
-                CheckSearchCriteria("True", Me.cboCriteria1.Text, strFiltro, "([Posting Date]", strWhereClause, blnNeedAND, True, AddressOf objDB.BuildSQLWhereClause)
+                CheckSearchCriteria(True, Me.cboCriteria1.Text, strFiltro, "([Posting Date]", strWhereClause, blnNeedAND, True, AddressOf objDB.BuildSQLWhereClause)
             End If
             If Me.txtCriteria2.Text <> "" AndAlso IsDigitText(Me.txtCriteria2.Text) Then
                 strFiltro1 = "20" & Mid(Me.txtCriteria2.Text, 5, 2) & "-" & Mid(Me.txtCriteria2.Text, 3, 2) & "-" & Mid(Me.txtCriteria2.Text, 1, 2)
-                CheckSearchCriteria("True", Me.cboCriteria2.Text, strFiltro1, "([Posting Date]", strWhereClause, blnNeedAND, True, AddressOf objDB.BuildSQLWhereClause)
+                CheckSearchCriteria(True, Me.cboCriteria2.Text, strFiltro1, "([Posting Date]", strWhereClause, blnNeedAND, True, AddressOf objDB.BuildSQLWhereClause)
             End If
 
 

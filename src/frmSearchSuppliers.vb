@@ -100,16 +100,16 @@ Public Class frmSearchSuppliers
             'BUILD THE FROM CLAUSE
             strSqlFrom = objDatabase.BuildSQLSelectFromClause("Clientes", Company)
             'GET SEARCH CRITERIA AND BUILD THE WHERE CLAUSE FOR EACH COMBO CRITERIA
-            CheckSearchCriteria((CType("False", Boolean)), cboCriteria1.Text, txtCriteria1.Text, "([No_]", strSqlWhere, WhereAdded, CType("False", Boolean), AddressOf objDatabase.BuildSQLWhereClause)
+            CheckSearchCriteria(False, cboCriteria1.Text, txtCriteria1.Text, "([No_]", strSqlWhere, WhereAdded, False, AddressOf objDatabase.BuildSQLWhereClause)
 
-            CheckSearchCriteria((CType("False", Boolean)), cboCriteria2.Text, txtCriteria2.Text, "([No_]", strSqlWhere, WhereAdded, CType("false", Boolean), AddressOf objDatabase.BuildSQLWhereClause)
+            CheckSearchCriteria(False, cboCriteria2.Text, txtCriteria2.Text, "([No_]", strSqlWhere, WhereAdded, False, AddressOf objDatabase.BuildSQLWhereClause)
 
             strSQL = strSqlFrom & strSqlWhere
 
             strWhereCriteriaSuppliers = strSqlWhere
 
             If controlform Then
-                strWhereCriteriaProducts = frmProducts.Filtro.ToString
+                strWhereCriteriaProducts = frmProducts.Filtro
             End If
 
             'DISPOSE OF DATABSE OBJECT
