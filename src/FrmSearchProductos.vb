@@ -74,7 +74,6 @@ Public Class frmSearchProductos
             Dim strWhereCriteria As String = ""
 
             Dim blnFirstClause As Boolean = False
-            Dim blnFirstExcludeClause As Boolean = False
             Dim myDB As New clsDatabase
             ' Add the SQL from clause to the base statement
             strBaseSQLStatement = myDB.BuildSQLSelectFromClause("Productos", Company)
@@ -120,7 +119,6 @@ Public Class frmSearchProductos
         Try
             Dim myDB As New clsDatabase
             Dim strSQL As String = ""
-            Dim myTransaction As Object = New Object
 
             ' Build the SQL statement
             strSQL = BuildSQLStatement()
@@ -158,7 +156,6 @@ Public Class frmSearchProductos
         Dim cmSaldo As System.Data.SqlClient.SqlCommand
         Dim Saldo As Decimal
         Dim strSQL As String = ""
-        Dim dtr As SqlDataReader
 
 
         cnSaldo.Open()
@@ -182,13 +179,11 @@ Public Class frmSearchProductos
         'Mostramos los resultados en pantalla
         Dim dbR As clsDatabase = New clsDatabase
         Dim dr As SqlDataReader
-        Dim code As Long
         Dim dsT As DataSet = New DataSet
         Dim dtTable As DataTable
         Dim dcColumn As DataColumn = New DataColumn
         Dim StrComp As String
         Dim dFiltroDesde, dFiltroHasta As Date
-        Dim drRow As DataRow
         Dim dDesdeCampo, dHastaCampo As Date
 
 

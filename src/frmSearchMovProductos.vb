@@ -71,7 +71,6 @@ Public Class frmSearchMovProductos
             Dim strSQL2 As String = ""
             Dim strWhere As String = ""
             Dim blnFirstCriteria As Boolean = False
-            Dim blnSortBy As Boolean = False
             Dim clsSearch As New clsDatabase
             Dim FechaDesde As String
             Dim FechaHasta As String

@@ -75,14 +75,12 @@ Public Class frmSearchProducts
 
 
             Dim blnNeedAND As Boolean
-            Dim blnWhereConstructed As Boolean
             Dim objDB As clsDatabase
             Dim strSQLStatement As String = ""
             Dim strSelectFromClause As String = ""
             Dim strWhereClause As String = ""
             Dim strFiltro, strFiltro1 As String
 
-            blnWhereConstructed = False
             blnNeedAND = False
             objDB = New clsDatabase
             strSelectFromClause = objDB.BuildSQLSelectFromClause("Mov. Clientes", Company)

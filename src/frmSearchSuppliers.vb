@@ -90,7 +90,6 @@ Public Class frmSearchSuppliers
 
 
             Dim WhereAdded As Boolean = False
-            Dim ShipmentWhereAdded As Boolean = False
             Dim objDatabase As New clsDatabase()
 
             'INITIALIZE VARIABLES
