@@ -1,7 +1,7 @@
 Imports MainApp
 
 ''' <summary>
-''' Jobs 9 to 12: customer search, customer ledger date range, payment aging report and clearing.
+''' Customer search, customer ledger date range, payment aging report and clearing.
 ''' </summary>
 <Collection("Erp")>
 Public Class CustomerTests

@@ -2,7 +2,7 @@ Imports System.IO
 Imports MainApp
 
 ''' <summary>
-''' Jobs 1 to 5: connection settings, built-in reports, a report from a file, support and links.
+''' Connection settings, built-in reports, a report from a file, support and links.
 ''' </summary>
 Public Class Form1Tests
     Implements IDisposable

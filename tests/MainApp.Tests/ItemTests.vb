@@ -1,7 +1,7 @@
 Imports MainApp
 
 ''' <summary>
-''' Jobs 6 to 8: item search, item ledger date range and item sales evolution report.
+''' Item search, item ledger date range and item sales evolution report.
 ''' </summary>
 <Collection("Erp")>
 Public Class ItemTests
